@@ -559,7 +559,7 @@ Public Class Form1
 
                     dodajopis("Wczytuję listę plików...")
 
-                    sciezka = JK_LastChar(FolderBrowserDialog1.SelectedPath, "\")
+                    sciezka = JK_LastChar(FolderBrowserDialog1.SelectedPath, IO.Path.DirectorySeparatorChar)
 
                     If System.IO.Directory.Exists(sciezka) Then
                         Rejestr_Zapisz("Ostatnia scieżka", FolderBrowserDialog1.SelectedPath, False)
@@ -867,24 +867,24 @@ Public Class Form1
                     ' The first segment after the base folder is the item code: "C:\F\AB12\x.jpg"
                     ' looks up "AB12".
                     If RadioButton_PoFolderach.Checked Then
-                        dodajopis("Dodaję " & strFile & vbCrLf & "dla towaru: " & _NazwaPliku_Foto.Split("\")(0))
+                        dodajopis("Dodaję " & strFile & vbCrLf & "dla towaru: " & _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0))
 
                         If RadioButton_KodTowaru.Checked Then
-                            ITowar = Towary.Item("Twr_Kod = '" & _NazwaPliku_Foto.Split("\")(0).Replace("'", "''") & "'")
+                            ITowar = Towary.Item("Twr_Kod = '" & _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0).Replace("'", "''") & "'")
                         ElseIf RadioButton_EAN.Checked Then
-                            ITowar = Towary.Item("Twr_EAN = '" & _NazwaPliku_Foto.Split("\")(0).Replace("'", "''") & "'")
+                            ITowar = Towary.Item("Twr_EAN = '" & _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0).Replace("'", "''") & "'")
                         ElseIf RadioButton_KodDostawcy.Checked Then
-                            ITowar = Towary.Item("Twr_KodDostawcy = '" & _NazwaPliku_Foto.Split("\")(0).Replace("'", "''") & "'")
+                            ITowar = Towary.Item("Twr_KodDostawcy = '" & _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0).Replace("'", "''") & "'")
                         Else
-                            ITowar = Towary.Item("Twr_NumerKat = '" & _NazwaPliku_Foto.Split("\")(0).Replace("'", "''") & "'")
+                            ITowar = Towary.Item("Twr_NumerKat = '" & _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0).Replace("'", "''") & "'")
                         End If
-                        _sciezka_do_foto = sciezka & IIf(RadioButton_PoFolderach.Checked, _NazwaPliku_Foto.Split("\")(0) & "\", sciezka)
-                        ' Rebuilds the full path and then splits it at the last backslash.
+                        _sciezka_do_foto = sciezka & IIf(RadioButton_PoFolderach.Checked, _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, sciezka)
+                        ' Rebuilds the full path and then splits it at the last path separator.
                         ' "C:\F\AB12\sub\x.jpg" gives folder "C:\F\AB12\sub\" and file "x.jpg".
-                        _kod_towaru_foto = strFile.Replace(sciezka & IIf(RadioButton_PoFolderach.Checked, _NazwaPliku_Foto.Split("\")(0) & "\", _NazwaPliku_Foto), "")
+                        _kod_towaru_foto = strFile.Replace(sciezka & IIf(RadioButton_PoFolderach.Checked, _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, _NazwaPliku_Foto), "")
                         _sciezka_do_foto += _kod_towaru_foto
-                        _kod_towaru_foto = Mid(_sciezka_do_foto, InStrRev(_sciezka_do_foto, "\") + 1)
-                        _sciezka_do_foto = Mid(_sciezka_do_foto, 1, InStrRev(_sciezka_do_foto, "\"))
+                        _kod_towaru_foto = Mid(_sciezka_do_foto, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar) + 1)
+                        _sciezka_do_foto = Mid(_sciezka_do_foto, 1, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar))
                         oo()
                     Else
                         dodajopis("Dodaję " & strFile & vbCrLf & "dla towaru: " & _NazwaPliku_Foto)
