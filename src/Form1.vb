@@ -900,7 +900,7 @@ Public Class Form1
                         End If
                         ' The uppercased extension is kept, so "AB12_1.jpg" is passed as
                         ' "AB12_1.JPG".
-                        _kod_towaru_foto = Mid(strFile, (sciezka & TextBox2.Text.Trim).Length + 1).ToUpper
+                        _kod_towaru_foto = Mid(strFile, sciezka.Length + 1).ToUpper
                         _sciezka_do_foto = sciezka
                         oo()
                     End If
