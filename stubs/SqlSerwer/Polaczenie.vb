@@ -179,19 +179,20 @@ Friend Class Polaczenie
         Wykonaj(_Sql, _Parametry, True)
     End Sub
 
-    ''' <summary>Reads a parameter's TYPE_INFO and value; strings, numbers and bytes as SQLite takes them, NULL as DBNull.</summary>
+    ''' <summary>Reads a parameter's TYPE_INFO and value: integers and bits, strings, bytes; NULL as DBNull.</summary>
     Private Function Wartosc(r As BinaryReader) As Object
-        Dim _Typ = r.ReadByte(), _Skala = 0, _Kolacja As Byte() = Nothing, _Bajty As Byte()
+        Dim _Typ = r.ReadByte(), _Kolacja As Byte() = Nothing, _Bajty As Byte()
         Select Case _Typ
             Case &H1F : Return DBNull.Value
-            Case &H30, &H32 : Return Liczba(_Typ, r.ReadBytes(1), 0)
-            Case &H34 : Return Liczba(_Typ, r.ReadBytes(2), 0)
-            Case &H38, &H3A, &H3B, &H7A : Return Liczba(_Typ, r.ReadBytes(4), 0)
-            Case &H3C, &H3D, &H3E, &H7F : Return Liczba(_Typ, r.ReadBytes(8), 0)
-            Case &H24, &H26, &H68, &H6D, &H6E, &H6F : r.ReadByte()
-            Case &H6A, &H6C : r.ReadByte() : r.ReadByte() : _Skala = r.ReadByte()
-            Case &H28
-            Case &H29, &H2A, &H2B : _Skala = r.ReadByte()
+            Case &H30, &H32 : Return Liczba(r.ReadBytes(1))
+            Case &H34 : Return Liczba(r.ReadBytes(2))
+            Case &H38 : Return Liczba(r.ReadBytes(4))
+            Case &H7F : Return Liczba(r.ReadBytes(8))
+            Case &H26, &H68 ' intn, bitn
+                r.ReadByte()
+                _Bajty = r.ReadBytes(r.ReadByte())
+                If _Bajty.Length = 0 Then Return DBNull.Value
+                Return Liczba(_Bajty)
             Case &HA5, &HA7, &HAD, &HAF, &HE7, &HEF ' (n)(var)char, (var)binary; maximum length &HFFFF = PLP
                 Dim _Maks = r.ReadUInt16()
                 If _Typ = &HA7 OrElse _Typ = &HAF OrElse _Typ = &HE7 OrElse _Typ = &HEF Then _Kolacja = r.ReadBytes(5)
@@ -207,12 +208,8 @@ Friend Class Polaczenie
                 If _Typ <> &H22 Then _Kolacja = r.ReadBytes(5)
                 Dim n = r.ReadInt32()
                 Return Napis(_Typ, If(n = -1, Nothing, r.ReadBytes(n)), _Kolacja)
-            Case Else
-                Throw New NotSupportedException("parameter type 0x" & Hex(_Typ))
         End Select
-        _Bajty = r.ReadBytes(r.ReadByte())
-        If _Bajty.Length = 0 Then Return DBNull.Value
-        Return Liczba(_Typ, _Bajty, _Skala)
+        Throw New NotSupportedException("parameter type 0x" & Hex(_Typ))
     End Function
 
     ''' <summary>Chunks of a PLP value up to the terminator; Nothing for NULL.</summary>
@@ -239,49 +236,14 @@ Friend Class Polaczenie
         End Select
     End Function
 
-    ''' <summary>Fixed-size values: integers and bits, floats, money, decimal, date/time (as text), uniqueidentifier (as text).</summary>
-    Private Shared Function Liczba(_Typ As Byte, b As Byte(), _Skala As Integer) As Object
-        Select Case _Typ
-            Case &H30, &H32, &H34, &H38, &H7F, &H26, &H68
-                Select Case b.Length
-                    Case 1 : Return CLng(b(0))
-                    Case 2 : Return CLng(BitConverter.ToInt16(b, 0))
-                    Case 4 : Return CLng(BitConverter.ToInt32(b, 0))
-                    Case Else : Return BitConverter.ToInt64(b, 0)
-                End Select
-            Case &H3B, &H3E, &H6D
-                If b.Length = 4 Then Return CDbl(BitConverter.ToSingle(b, 0))
-                Return BitConverter.ToDouble(b, 0)
-            Case &H3C, &H7A, &H6E
-                If b.Length = 4 Then Return BitConverter.ToInt32(b, 0) / 10000.0
-                Return (CLng(BitConverter.ToInt32(b, 0)) << 32 Or BitConverter.ToUInt32(b, 4)) / 10000.0
-            Case &H6A, &H6C
-                Array.Resize(b, 17)
-                Return CDbl(New Decimal(BitConverter.ToInt32(b, 1), BitConverter.ToInt32(b, 5), BitConverter.ToInt32(b, 9), b(0) = 0, CByte(_Skala)))
-            Case &H3A, &H3D, &H6F
-                Dim _Data = New DateTime(1900, 1, 1)
-                If b.Length = 4 Then
-                    _Data = _Data.AddDays(BitConverter.ToUInt16(b, 0)).AddMinutes(BitConverter.ToUInt16(b, 2))
-                Else
-                    _Data = _Data.AddDays(BitConverter.ToInt32(b, 0)).AddTicks(BitConverter.ToUInt32(b, 4) * 100000L \ 3)
-                End If
-                Return _Data.ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture)
-            Case &H28, &H29, &H2A, &H2B ' date, time, datetime2, datetimeoffset (UTC)
-                Dim n = b.Length, _Dni = 0, _Czas As Long = 0
-                If _Typ = &H2B Then n -= 2
-                If _Typ <> &H29 Then
-                    _Dni = b(n - 3) Or CInt(b(n - 2)) << 8 Or CInt(b(n - 1)) << 16
-                    n -= 3
-                End If
-                For i = n - 1 To 0 Step -1
-                    _Czas = _Czas * 256 + b(i)
-                Next
-                Dim _Data = New DateTime(1, 1, 1).AddDays(_Dni).AddTicks(_Czas * CLng(10 ^ (7 - _Skala)))
-                Dim _Format = If(_Typ = &H28, "yyyy-MM-dd", If(_Typ = &H29, "HH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm:ss.FFFFFFF"))
-                Return _Data.ToString(_Format, CultureInfo.InvariantCulture)
-            Case &H24 : Return New Guid(b).ToString().ToUpperInvariant()
+    ''' <summary>A little-endian integer of 1, 2, 4 or 8 bytes.</summary>
+    Private Shared Function Liczba(b As Byte()) As Object
+        Select Case b.Length
+            Case 1 : Return CLng(b(0))
+            Case 2 : Return CLng(BitConverter.ToInt16(b, 0))
+            Case 4 : Return CLng(BitConverter.ToInt32(b, 0))
+            Case Else : Return BitConverter.ToInt64(b, 0)
         End Select
-        Throw New NotSupportedException("parameter type 0x" & Hex(_Typ))
     End Function
 
     ' ---- running SQL ----
@@ -412,7 +374,6 @@ Friend Class Polaczenie
         If TypeOf v Is Double OrElse TypeOf v Is Single OrElse TypeOf v Is Decimal Then Return CDbl(v)
         If TypeOf v Is Boolean Then Return If(v, 1L, 0L)
         If TypeOf v Is DateTime Then Return CDate(v).ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF", CultureInfo.InvariantCulture)
-        If TypeOf v Is Guid Then Return v.ToString()
         If TypeOf v Is IConvertible Then Return Convert.ToInt64(v) ' the integer types
         Return Convert.ToString(v, CultureInfo.InvariantCulture)
     End Function
