@@ -42,7 +42,7 @@ Public Class Testy_Folder
                  Assert.Equal("AB12_1.JPG", _Link("DBL_NazwaPliku"))
                  Assert.Equal("AB12", _Link("Twr_Kod"))
                  Assert.Equal(1, _Link("DBL_ESklep"))
-                 Dim _Dane = Sql("SELECT DAB_Wartosc FROM CDN.DaneBinarne WHERE DAB_DABID = " & _Link("DBL_DABID"))
+                 Dim _Dane = Sql("SELECT DAB_Wartosc FROM CDN.DaneBinarne JOIN CDN.DaneBinarneLinki ON DBL_DABID = DAB_DABID")
                  Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(_Folder, "ab12_1.jpg")), CType(_Dane.Rows(0)(0), Byte()))
                  Assert.Equal("Dodano zdjęcie: " & _Folder & "/AB12_1.JPG", Okno.TSL_Status.Text)
              End Sub)

@@ -70,7 +70,7 @@ Public Class Testy_Mapowanie
                  End Using
                  Dim _Link = Linki().Rows.Cast(Of DataRow).Single()
                  Assert.Equal({"CD34_1.JPG", "CD34"}, {_Link(0), _Link(1)})
-                 Assert.Equal(_Zdjecie, Sql("SELECT DAB_Wartosc FROM CDN.DaneBinarne WHERE DAB_DABID = " & _Link("DBL_DABID")).Rows(0)(0))
+                 Assert.Equal(_Zdjecie, Sql("SELECT DAB_Wartosc FROM CDN.DaneBinarne JOIN CDN.DaneBinarneLinki ON DBL_DABID = DAB_DABID").Rows(0)(0))
              End Sub)
     End Sub
 
