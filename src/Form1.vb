@@ -85,7 +85,7 @@ Public Class Form1
       ComboBox_Atrybut.DataSource = __Dt
       ComboBox_Atrybut.DisplayMember = "DeA_Kod"
       ComboBox_Atrybut.ValueMember = "DeA_DeAId"
-      ComboBox_Atrybut.SelectedText = Rejestr_Odczytaj("Kod atrybutu foto", False)
+      ComboBox_Atrybut.Text = Rejestr_Odczytaj("Kod atrybutu foto", False)
       ' Falls back to the first attribute when the saved code selected nothing.
       If ComboBox_Atrybut.SelectedIndex = -1 Then ComboBox_Atrybut.SelectedIndex = 0
     Else

@@ -7,6 +7,7 @@ Public Class Testy_Start
     Public Sub Start_OknoDemoZAtrybutamiBinarnymiZBazy()
         NaUI(Sub()
                  Assert.StartsWith("Opt Importer Foto [DEMO ver.", Okno.Text)
+                 Assert.Equal(2, Okno.ComboBox_Atrybut.Items.Count)
                  Assert.Equal("FOTO", Okno.ComboBox_Atrybut.Text)
                  Assert.Equal(1, CInt(Okno.ComboBox_Atrybut.SelectedValue))
                  Assert.False(Okno.GroupBox_Kompresja.Enabled)
