@@ -179,35 +179,31 @@ Friend Class Polaczenie
         Wykonaj(_Sql, _Parametry, True)
     End Sub
 
-    ''' <summary>Reads a parameter's TYPE_INFO and value: integers and bits, strings, bytes; NULL as DBNull.</summary>
+    ''' <summary>Reads a parameter's TYPE_INFO and value, in the types that SqlClient sends: intn,
+    ''' nvarchar/nchar, varbinary/binary (PLP when the maximum length is &amp;HFFFF), image, ntext; NULL as DBNull.</summary>
     Private Function Wartosc(r As BinaryReader) As Object
-        Dim _Typ = r.ReadByte(), _Kolacja As Byte() = Nothing, _Bajty As Byte()
+        Dim _Typ = r.ReadByte(), _Bajty As Byte()
         Select Case _Typ
-            Case &H1F : Return DBNull.Value
-            Case &H30, &H32 : Return Liczba(r.ReadBytes(1))
-            Case &H34 : Return Liczba(r.ReadBytes(2))
-            Case &H38 : Return Liczba(r.ReadBytes(4))
-            Case &H7F : Return Liczba(r.ReadBytes(8))
-            Case &H26, &H68 ' intn, bitn
+            Case &H26 ' intn
                 r.ReadByte()
                 _Bajty = r.ReadBytes(r.ReadByte())
                 If _Bajty.Length = 0 Then Return DBNull.Value
                 Return Liczba(_Bajty)
-            Case &HA5, &HA7, &HAD, &HAF, &HE7, &HEF ' (n)(var)char, (var)binary; maximum length &HFFFF = PLP
+            Case &HA5, &HAD, &HE7, &HEF
                 Dim _Maks = r.ReadUInt16()
-                If _Typ = &HA7 OrElse _Typ = &HAF OrElse _Typ = &HE7 OrElse _Typ = &HEF Then _Kolacja = r.ReadBytes(5)
+                If _Typ = &HE7 OrElse _Typ = &HEF Then r.ReadBytes(5) ' collation
                 If _Maks = &HFFFF Then
                     _Bajty = Plp(r)
                 Else
                     Dim n = r.ReadUInt16()
                     _Bajty = If(n = &HFFFF, Nothing, r.ReadBytes(n))
                 End If
-                Return Napis(_Typ, _Bajty, _Kolacja)
-            Case &H22, &H23, &H63 ' image, text, ntext
+                Return Napis(_Typ, _Bajty)
+            Case &H22, &H63 ' image, ntext
                 r.ReadInt32()
-                If _Typ <> &H22 Then _Kolacja = r.ReadBytes(5)
+                If _Typ = &H63 Then r.ReadBytes(5) ' collation
                 Dim n = r.ReadInt32()
-                Return Napis(_Typ, If(n = -1, Nothing, r.ReadBytes(n)), _Kolacja)
+                Return Napis(_Typ, If(n = -1, Nothing, r.ReadBytes(n)))
         End Select
         Throw New NotSupportedException("parameter type 0x" & Hex(_Typ))
     End Function
@@ -224,16 +220,10 @@ Friend Class Polaczenie
         Return _Wynik.ToArray()
     End Function
 
-    Private Shared Function Napis(_Typ As Byte, _Bajty As Byte(), _Kolacja As Byte()) As Object
+    Private Shared Function Napis(_Typ As Byte, _Bajty As Byte()) As Object
         If _Bajty Is Nothing Then Return DBNull.Value
-        Select Case _Typ
-            Case &HE7, &HEF, &H63 : Return Encoding.Unicode.GetString(_Bajty)
-            Case &HA7, &HAF, &H23
-                Dim _Strona = 1252
-                If _Kolacja(4) = 0 Then _Strona = CultureInfo.GetCultureInfo(_Kolacja(0) Or CInt(_Kolacja(1)) << 8 Or (_Kolacja(2) And 15) << 16).TextInfo.ANSICodePage
-                Return Encoding.GetEncoding(_Strona).GetString(_Bajty)
-            Case Else : Return _Bajty
-        End Select
+        If _Typ = &HE7 OrElse _Typ = &HEF OrElse _Typ = &H63 Then Return Encoding.Unicode.GetString(_Bajty)
+        Return _Bajty
     End Function
 
     ''' <summary>A little-endian integer of 1, 2, 4 or 8 bytes.</summary>
@@ -372,9 +362,8 @@ Friend Class Polaczenie
         If v Is Nothing OrElse v Is DBNull.Value Then Return DBNull.Value
         If TypeOf v Is String OrElse TypeOf v Is Byte() Then Return v
         If TypeOf v Is Double OrElse TypeOf v Is Single OrElse TypeOf v Is Decimal Then Return CDbl(v)
-        If TypeOf v Is Boolean Then Return If(v, 1L, 0L)
         If TypeOf v Is DateTime Then Return CDate(v).ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF", CultureInfo.InvariantCulture)
-        If TypeOf v Is IConvertible Then Return Convert.ToInt64(v) ' the integer types
+        If TypeOf v Is IConvertible Then Return Convert.ToInt64(v) ' the integer types and Boolean
         Return Convert.ToString(v, CultureInfo.InvariantCulture)
     End Function
 
