@@ -878,10 +878,10 @@ Public Class Form1
                         Else
                             ITowar = Towary.Item("Twr_NumerKat = '" & _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0).Replace("'", "''") & "'")
                         End If
-                        _sciezka_do_foto = sciezka & IIf(RadioButton_PoFolderach.Checked, _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, sciezka)
+                        _sciezka_do_foto = sciezka & IIf(RadioButton_PoFolderach.Checked, Mid(strFile, sciezka.Length + 1).Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, sciezka)
                         ' Rebuilds the full path and then splits it at the last path separator.
                         ' "C:\F\AB12\sub\x.jpg" gives folder "C:\F\AB12\sub\" and file "x.jpg".
-                        _kod_towaru_foto = strFile.Replace(sciezka & IIf(RadioButton_PoFolderach.Checked, _NazwaPliku_Foto.Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, _NazwaPliku_Foto), "")
+                        _kod_towaru_foto = strFile.Replace(sciezka & IIf(RadioButton_PoFolderach.Checked, Mid(strFile, sciezka.Length + 1).Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, _NazwaPliku_Foto), "")
                         _sciezka_do_foto += _kod_towaru_foto
                         _kod_towaru_foto = Mid(_sciezka_do_foto, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar) + 1)
                         _sciezka_do_foto = Mid(_sciezka_do_foto, 1, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar))

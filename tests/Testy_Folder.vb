@@ -52,7 +52,7 @@ Public Class Testy_Folder
     Public Sub Import_PoFolderach_PierwszyFolderToKodTowaru()
         NaUI(Sub()
                  Okno.RadioButton_PoFolderach.Checked = True
-                 Wczytaj(Folder("AB12/sub/x.jpg"))
+                 Wczytaj(Folder("ab12/sub/x.jpg"))
                  Okno.Button_Zapisz.PerformClick()
                  Dim _Link = Linki().Rows.Cast(Of DataRow).Single()
                  Assert.Equal("x.jpg", _Link("DBL_NazwaPliku"))
