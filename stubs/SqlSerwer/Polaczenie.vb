@@ -1,8 +1,8 @@
 ' Stand-in for Microsoft SQL Server (the real server can't be had here): one client connection,
-' speaking as much of TDS 7.4 as System.Data.SqlClient uses: PRELOGIN (no encryption), LOGIN7 (any
-' login), SQL batches, RPC sp_executesql with parameters, and ATTENTION. The SQL goes to SQLite with
-' @@IDENTITY turned into last_insert_rowid(); results go back as COLMETADATA/ROW/DONE tokens (int or
-' bigint, float, nvarchar(max), varbinary(max)), SQLite errors as ERROR tokens.
+' speaking as much of TDS 7.4 as System.Data.SqlClient uses here: PRELOGIN (no encryption), LOGIN7
+' (any login), SQL batches and RPC sp_executesql with parameters. The SQL goes to SQLite with
+' @@IDENTITY turned into last_insert_rowid(); results go back as COLMETADATA/ROW/DONE tokens (int,
+' nvarchar(max), varbinary(max)), SQLite errors as ERROR tokens.
 Imports System.Globalization
 Imports System.IO
 Imports System.Net.Sockets
@@ -15,7 +15,7 @@ Friend Class Polaczenie
     ' Polish_CI_AS: LCID 0x0415, case-insensitive, accent-sensitive (code page 1250).
     Private Shared ReadOnly Kolacja As Byte() = {&H15, &H4, &HD0, &H0, &H0}
     Private Shared _Licznik As Integer = 50
-    Private Const DONE_MORE = &H1, DONE_ERROR = &H2, DONE_COUNT = &H10, DONE_ATTN = &H20
+    Private Const DONE_MORE = &H1, DONE_ERROR = &H2, DONE_COUNT = &H10
 
     Private ReadOnly _Klient As TcpClient
     Private ReadOnly _Strumien As NetworkStream
@@ -50,7 +50,6 @@ Friend Class Polaczenie
                             Blad(50000, ex.Message)
                             Done(&HFE, DONE_ERROR, 0, 0)
                         End Try
-                    Case 6 : Done(&HFD, DONE_ATTN, 0, 0)
                     Case Else : Done(&HFD, 0, 0, 0)
                 End Select
                 Wyslij()
@@ -158,29 +157,23 @@ Friend Class Polaczenie
 
     ' ---- RPC ----
 
-    ''' <summary>sp_executesql (ProcID 10 or by name): statement, declarations, then the parameters; any other procedure name is run as SQL.</summary>
+    ''' <summary>sp_executesql, the one procedure SqlClient calls here: statement, declarations, then the parameters.</summary>
     Private Sub Rpc(_Dane As Byte())
         Dim r As New BinaryReader(New MemoryStream(_Dane))
-        r.BaseStream.Position = r.ReadInt32() ' ALL_HEADERS
-        Dim _Procedura As String, _Dlugosc = r.ReadUInt16()
-        If _Dlugosc = &HFFFF Then _Procedura = "#" & r.ReadUInt16() Else _Procedura = Encoding.Unicode.GetString(r.ReadBytes(_Dlugosc * 2))
-        r.ReadUInt16() ' option flags
+        r.BaseStream.Position = r.ReadInt32() + 6 ' ALL_HEADERS; &HFFFF and ProcID 10; option flags
         Dim _Parametry As New List(Of SqliteParameter)
         Do While r.BaseStream.Position < _Dane.Length
             Dim _Nazwa = Encoding.Unicode.GetString(r.ReadBytes(r.ReadByte() * 2))
             r.ReadByte() ' status flags
             _Parametry.Add(New SqliteParameter(_Nazwa) With {.Value = Wartosc(r)})
         Loop
-        Dim _Sql = _Procedura
-        If _Procedura = "#10" OrElse _Procedura.EndsWith("sp_executesql", StringComparison.OrdinalIgnoreCase) Then
-            _Sql = Convert.ToString(_Parametry(0).Value)
-            _Parametry.RemoveRange(0, Math.Min(2, _Parametry.Count))
-        End If
+        Dim _Sql = Convert.ToString(_Parametry(0).Value)
+        _Parametry.RemoveRange(0, Math.Min(2, _Parametry.Count))
         Wykonaj(_Sql, _Parametry, True)
     End Sub
 
-    ''' <summary>Reads a parameter's TYPE_INFO and value, in the types that SqlClient sends: intn,
-    ''' nvarchar/nchar, varbinary/binary (PLP when the maximum length is &amp;HFFFF), image, ntext; NULL as DBNull.</summary>
+    ''' <summary>Reads a parameter's TYPE_INFO and value, in the types that SqlClient sends here: intn
+    ''' (4 bytes), nvarchar and image; NULL as DBNull.</summary>
     Private Function Wartosc(r As BinaryReader) As Object
         Dim _Typ = r.ReadByte(), _Bajty As Byte()
         Select Case _Typ
@@ -188,52 +181,19 @@ Friend Class Polaczenie
                 r.ReadByte()
                 _Bajty = r.ReadBytes(r.ReadByte())
                 If _Bajty.Length = 0 Then Return DBNull.Value
-                Return Liczba(_Bajty)
-            Case &HA5, &HAD, &HE7, &HEF
-                Dim _Maks = r.ReadUInt16()
-                If _Typ = &HE7 OrElse _Typ = &HEF Then r.ReadBytes(5) ' collation
-                If _Maks = &HFFFF Then
-                    _Bajty = Plp(r)
-                Else
-                    Dim n = r.ReadUInt16()
-                    _Bajty = If(n = &HFFFF, Nothing, r.ReadBytes(n))
-                End If
-                Return Napis(_Typ, _Bajty)
-            Case &H22, &H63 ' image, ntext
+                Return CLng(BitConverter.ToInt32(_Bajty, 0))
+            Case &HE7 ' nvarchar
+                r.ReadBytes(7) ' maximum length, collation
+                Dim n = r.ReadUInt16()
+                If n = &HFFFF Then Return DBNull.Value
+                Return Encoding.Unicode.GetString(r.ReadBytes(n))
+            Case &H22 ' image
                 r.ReadInt32()
-                If _Typ = &H63 Then r.ReadBytes(5) ' collation
                 Dim n = r.ReadInt32()
-                Return Napis(_Typ, If(n = -1, Nothing, r.ReadBytes(n)))
+                If n = -1 Then Return DBNull.Value
+                Return r.ReadBytes(n)
         End Select
         Throw New NotSupportedException("parameter type 0x" & Hex(_Typ))
-    End Function
-
-    ''' <summary>Chunks of a PLP value up to the terminator; Nothing for NULL.</summary>
-    Private Shared Function Plp(r As BinaryReader) As Byte()
-        If r.ReadUInt64() = UInt64.MaxValue Then Return Nothing
-        Dim _Wynik As New MemoryStream
-        Do
-            Dim n = r.ReadInt32()
-            If n = 0 Then Exit Do
-            _Wynik.Write(r.ReadBytes(n), 0, n)
-        Loop
-        Return _Wynik.ToArray()
-    End Function
-
-    Private Shared Function Napis(_Typ As Byte, _Bajty As Byte()) As Object
-        If _Bajty Is Nothing Then Return DBNull.Value
-        If _Typ = &HE7 OrElse _Typ = &HEF OrElse _Typ = &H63 Then Return Encoding.Unicode.GetString(_Bajty)
-        Return _Bajty
-    End Function
-
-    ''' <summary>A little-endian integer of 1, 2, 4 or 8 bytes.</summary>
-    Private Shared Function Liczba(b As Byte()) As Object
-        Select Case b.Length
-            Case 1 : Return CLng(b(0))
-            Case 2 : Return CLng(BitConverter.ToInt16(b, 0))
-            Case 4 : Return CLng(BitConverter.ToInt32(b, 0))
-            Case Else : Return BitConverter.ToInt64(b, 0)
-        End Select
     End Function
 
     ' ---- running SQL ----
@@ -280,18 +240,13 @@ Friend Class Polaczenie
         End If
     End Sub
 
-    ''' <summary>The statements of a batch, split at the semicolons outside quotes, brackets and comments.</summary>
+    ''' <summary>The statements of a batch, split at the semicolons outside single quotes (a file name in a filter may hold one).</summary>
     Private Shared Function Podziel(_Sql As String) As List(Of String)
         Dim _Zdania As New List(Of String), _Poczatek = 0, i = 0
         Do While i < _Sql.Length
             Dim c = _Sql(i)
-            If c = "'"c OrElse c = """"c OrElse c = "`"c OrElse c = "["c Then
-                i = _Sql.IndexOf(If(c = "["c, "]"c, c), i + 1)
-            ElseIf c = "-"c AndAlso i + 1 < _Sql.Length AndAlso _Sql(i + 1) = "-"c Then
-                i = _Sql.IndexOf(vbLf, i)
-            ElseIf c = "/"c AndAlso i + 1 < _Sql.Length AndAlso _Sql(i + 1) = "*"c Then
-                i = _Sql.IndexOf("*/", i + 2)
-                If i >= 0 Then i += 1
+            If c = "'"c Then
+                i = _Sql.IndexOf(c, i + 1)
             ElseIf c = ";"c Then
                 _Zdania.Add(_Sql.Substring(_Poczatek, i - _Poczatek))
                 _Poczatek = i + 1
@@ -308,11 +263,11 @@ Friend Class Polaczenie
     ''' <summary>Writes COLMETADATA and the ROWs of a result; returns the row count.</summary>
     Private Function Wynik(c As SqliteDataReader) As Long
         Dim n = c.FieldCount
-        Dim _Nazwy(n - 1) As String, _Rodzaje(n - 1) As Integer, _Duze(n - 1) As Boolean
+        Dim _Nazwy(n - 1) As String, _Rodzaje(n - 1) As Integer
         For i = 0 To n - 1
             _Nazwy(i) = c.GetName(i)
             Dim _Typ = If(c.GetDataTypeName(i), "").ToUpperInvariant() ' declared type, for columns without a value
-            _Rodzaje(i) = If(_Typ.Contains("INT"), -1, If(_Typ.Contains("REAL") OrElse _Typ.Contains("FLOA") OrElse _Typ.Contains("DOUB"), -2, If(_Typ.Contains("BLOB"), -4, -3)))
+            _Rodzaje(i) = If(_Typ.Contains("INT"), -1, If(_Typ.Contains("BLOB"), -4, -3))
         Next
         Dim _Wiersze As New List(Of Object())
         Do While c.Read()
@@ -320,10 +275,9 @@ Friend Class Polaczenie
             For i = 0 To n - 1
                 Dim v = Zwyczajna(c.GetValue(i))
                 _Wiersz(i) = v
-                ' kind: 1 integer, 2 real, 3 text, 4 blob; mixed kinds take the wider one
-                Dim k = If(TypeOf v Is Long, 1, If(TypeOf v Is Double, 2, If(TypeOf v Is String, 3, If(TypeOf v Is Byte(), 4, 0))))
+                ' kind: 1 integer, 3 text, 4 blob; mixed kinds take the wider one
+                Dim k = If(TypeOf v Is Long, 1, If(TypeOf v Is String, 3, If(TypeOf v Is Byte(), 4, 0)))
                 If k > 0 Then _Rodzaje(i) = Math.Max(_Rodzaje(i), k)
-                If k = 1 AndAlso (v > Integer.MaxValue OrElse v < Integer.MinValue) Then _Duze(i) = True
             Next
             _Wiersze.Add(_Wiersz)
         Loop
@@ -332,8 +286,7 @@ Friend Class Polaczenie
             _Rodzaje(i) = Math.Abs(_Rodzaje(i))
             W.Write(0) : W.Write(CUShort(1)) ' user type, flags: nullable
             Select Case _Rodzaje(i)
-                Case 1 : W.Write(New Byte() {&H26, If(_Duze(i), 8, 4)})
-                Case 2 : W.Write(New Byte() {&H6D, 8})
+                Case 1 : W.Write(New Byte() {&H26, 4})
                 Case 3 : W.Write(New Byte() {&HE7, &HFF, &HFF}) : W.Write(Kolacja)
                 Case 4 : W.Write(New Byte() {&HA5, &HFF, &HFF})
             End Select
@@ -344,11 +297,9 @@ Friend Class Polaczenie
             For i = 0 To n - 1
                 Dim v = _Wiersz(i)
                 Select Case If(v Is DBNull.Value, -_Rodzaje(i), _Rodzaje(i))
-                    Case -1, -2 : W.Write(CByte(0))
+                    Case -1 : W.Write(CByte(0))
                     Case -3, -4 : W.Write(UInt64.MaxValue)
-                    Case 1
-                        If _Duze(i) Then W.Write(CByte(8)) : W.Write(CLng(v)) Else W.Write(CByte(4)) : W.Write(CInt(v))
-                    Case 2 : W.Write(CByte(8)) : W.Write(CDbl(v))
+                    Case 1 : W.Write(CByte(4)) : W.Write(CInt(v))
                     Case 3 : ZapiszPlp(Encoding.Unicode.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture)))
                     Case 4 : ZapiszPlp(If(TypeOf v Is Byte(), v, Encoding.UTF8.GetBytes(Convert.ToString(v, CultureInfo.InvariantCulture))))
                 End Select
@@ -357,12 +308,10 @@ Friend Class Polaczenie
         Return _Wiersze.Count
     End Function
 
-    ''' <summary>A value from SQLite as Long, Double, String, Byte() or DBNull.</summary>
+    ''' <summary>A value from SQLite as Long, String, Byte() or DBNull.</summary>
     Private Shared Function Zwyczajna(v As Object) As Object
         If v Is Nothing OrElse v Is DBNull.Value Then Return DBNull.Value
         If TypeOf v Is String OrElse TypeOf v Is Byte() Then Return v
-        If TypeOf v Is Double OrElse TypeOf v Is Single OrElse TypeOf v Is Decimal Then Return CDbl(v)
-        If TypeOf v Is DateTime Then Return CDate(v).ToString("yyyy-MM-dd HH:mm:ss.FFFFFFF", CultureInfo.InvariantCulture)
         If TypeOf v Is IConvertible Then Return Convert.ToInt64(v) ' the integer types and Boolean
         Return Convert.ToString(v, CultureInfo.InvariantCulture)
     End Function
