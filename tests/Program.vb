@@ -59,6 +59,7 @@ Public Module Program
         Okno.TextBox4.Text = "_"
         Okno.TextBox_typ_Plikow.Text = "jpg"
         Okno.TextBox_Przedrostek_Nazy_Pliku.Text = ""
+        Okno.Button_Zapisz.Enabled = False
         If Module_Form_Status._Form_Status IsNot Nothing Then Module_Form_Status._Form_Status.Lista.Items.Clear()
     End Sub
 
@@ -84,16 +85,38 @@ Public Module Program
         Return _Folder
     End Function
 
-    ''' <summary>Presses the buttons of these texts, one in each window that next opens modally.</summary>
-    Public Sub Odpowiedz(ParamArray _Przyciski() As String)
+    ''' <summary>Presses the buttons of these texts, one in each window that next opens modally; the
+    ''' list returned gets the titles of those windows.</summary>
+    Public Function Odpowiedz(ParamArray _Przyciski() As String) As List(Of String)
+        Dim _Tytuly As New List(Of String)
         Dim _Zegar As New Windows.Forms.Timer With {.Interval = 200}
         Dim _Ostatnia As Form = Nothing, _Nr As Integer = 0
         AddHandler _Zegar.Tick, Sub()
                                     For Each _Forma As Form In Application.OpenForms
                                         If _Forma.Modal AndAlso _Forma IsNot _Ostatnia AndAlso Kliknij(_Forma, _Przyciski(_Nr)) Then
+                                            _Tytuly.Add(_Forma.Text)
                                             _Ostatnia = _Forma
                                             _Nr += 1
                                             If _Nr = _Przyciski.Length Then _Zegar.Dispose()
+                                            Return
+                                        End If
+                                    Next
+                                End Sub
+        _Zegar.Start()
+        Return _Tytuly
+    End Function
+
+    ''' <summary>Types this path into the file name box of the file dialog that next opens, as a user
+    ''' does, and presses Open.</summary>
+    Public Sub WskazPlik(_Sciezka As String)
+        Dim _Zegar As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler _Zegar.Tick, Sub()
+                                    For Each _Forma As Form In Application.OpenForms
+                                        Dim _Nazwa = _Forma.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.Text.StartsWith("*."))
+                                        If _Forma.Modal AndAlso _Nazwa IsNot Nothing Then
+                                            _Nazwa.Text = _Sciezka
+                                            Kliknij(_Forma, "Open")
+                                            _Zegar.Dispose()
                                             Return
                                         End If
                                     Next

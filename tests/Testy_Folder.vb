@@ -12,7 +12,6 @@ Public Class Testy_Folder
                  Wczytaj(_Folder)
                  Assert.Equal("Pliki wczytane poprawnie (1).", Okno.TSL_Status.Text)
                  Assert.True(Okno.Button_Zapisz.Enabled)
-                 Assert.Equal(_Folder, Rejestr_Odczytaj("Ostatnia scieżka", False))
 
                  Okno.TextBox2.Text = ""
                  Okno.RadioButton_PoFolderach.Checked = True

@@ -24,6 +24,20 @@ Public Class Testy_Mapowanie
     End Sub
 
     <Fact>
+    Public Sub Mapowanie_WczytanieArkusza_BladOdczytuJestOstrzezeniem()
+        NaUI(Sub()
+                 Dim _Arkusz = IO.Path.Combine(Folder(), "mapowanie.xlsx")
+                 IO.File.WriteAllBytes(_Arkusz, {})
+                 Okno.RadioButton_Z_Mapowaniem.Checked = True
+                 WskazPlik(_Arkusz)
+                 Dim _Okna = Odpowiedz("OK")
+                 Okno.Button_Wczytaj.PerformClick()
+                 Assert.Equal({"Błąd"}, _Okna)
+                 Assert.False(Okno.Button_Zapisz.Enabled)
+             End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Mapowanie_ZalacznikiZWartosciamiTag()
         NaUI(Sub()
                  Importuj(Okno.RadioButton_Z_Mapowaniem, Folder("ab12_1.jpg"), "KOD,ZDJECIE,TagLink,TagAlt,TagRel,TagTitle",
