@@ -3,8 +3,9 @@ Imports JK_Bibliotekax_4
 Imports Xunit
 
 ''' <summary>
-''' The import from the mapping sheet. The Excel read needs OLE DB, which Mono lacks, so each test
-''' leaves the sheet's rows in GenerujDokumenty._DataTable and the workbook's folder as that read does.
+''' The mapping sheet. The Excel read needs OLE DB, which Mono lacks, so its load is tested on its error
+''' path, and each import test leaves the sheet's rows in GenerujDokumenty._DataTable and the workbook's
+''' folder as that read does.
 ''' </summary>
 Public Class Testy_Mapowanie
 
