@@ -11,6 +11,6 @@ mono stubs/SqlSerwer/bin/Debug/net48/SqlSerwer.exe "$port" "$tmp/firma.db" > "$t
 srv=$!
 trap 'kill $srv; rm -rf "$tmp"' EXIT
 until grep -q listening "$tmp/serwer.log"; do kill -0 $srv; sleep 0.2; done
-HOME=$tmp CDN_SERWER=127.0.0.1,$port MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" \
+HOME=$tmp TMPDIR=$tmp CDN_SERWER=127.0.0.1,$port MONO_IOMAP=all xvfb-run -a -s "-screen 0 1024x768x24" \
   mono "$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: *//')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
   tests/bin/Debug/net48/JKOptImporterFoto.Tests.dll -parallel none "$@"
