@@ -315,7 +315,7 @@ Public Class Form1
 
   ''' <summary>
   ''' Kept at form level so it can still be filled in after the nested Try blocks. It is reassigned
-  ''' on every call.
+  ''' for every file that is stored.
   ''' </summary>
   Dim Atrybut1 As CDNTwrb1.TwrAtrybut
     ''' <summary>
@@ -342,11 +342,6 @@ Public Class Form1
 
           'TWORZę ATTACH - WYMAGAJąCE!! -----------
           _Towar.Zalaczniki.AddNew()
-
-          ' Added before the file is read. If reading or inserting fails, both catches swallow the
-          ' error, and the attribute is kept with DABID 0.
-          Atrybut1 = _Towar.Atrybuty.AddNew
-          Atrybut1.DefAtrybut = _ATR
 
           '----------------------------------------
 
@@ -447,8 +442,13 @@ Public Class Form1
             dodajopis("#CBłąd dodawania danej binarnej atrybutu ! " & vbCrLf & vbCrLf & ex.Message)
           End Try
 
-          ' Still 0 when anything above failed.
-          Atrybut1.DABID = ITwrAtrybutDABID
+          ' Added only once the data is stored. When reading or inserting failed above, a catch
+          ' has logged it and the item gets no attribute.
+          If ITwrAtrybutDABID <> 0 Then
+            Atrybut1 = _Towar.Atrybuty.AddNew
+            Atrybut1.DefAtrybut = _ATR
+            Atrybut1.DABID = ITwrAtrybutDABID
+          End If
 
         End If
 
