@@ -62,7 +62,9 @@ Module GenerujDokumenty
                     ' Each pass keeps (100 - pom_procent)% of the previous size, e.g. 1000x800 at
                     ' 10 gives 900x720, then 810x648. The exit test comes after the first pass, so
                     ' the photo is always shrunk at least once.
+                    Dim pom_poprzednie As Image = pom_zdjecie
                     pom_zdjecie = New Bitmap(pom_zdjecie, CInt(pom_zdjecie.Width * (1 - (pom_procent / 100))), CInt(pom_zdjecie.Height * (1 - (pom_procent / 100))))
+                    pom_poprzednie.Dispose()
                 Catch ex As Exception
                     GenerujDokumenty_BLAD = True
                     If Not IsNothing(ex.InnerException) Then
@@ -77,7 +79,9 @@ Module GenerujDokumenty
                 Try
                     ' Only the width and height are taken from the step above; the pixels come
                     ' from _Zdjecie2.
+                    Dim pom_krok As Image = pom_zdjecie
                     pom_zdjecie = Resize(_Zdjecie2, pom_zdjecie.Width, pom_zdjecie.Height)
+                    pom_krok.Dispose()
                 Catch ex As Exception
                     If Not IsNothing(ex.InnerException) Then
                         dodajopis("#CBłąd konwersji pliku - zmiana rozmiaru bitmapy!" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.InnerException.Message)
@@ -109,6 +113,8 @@ Module GenerujDokumenty
                 Dim pom_wynik As Object = 0
             Catch ex As Exception
                 Dim pom_plik As Object = _Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper
+                GenerujDokumenty_BLAD = True
+                dodajopis("#CBłąd konwersji pliku - zapis pliku " & pom_plik & "!" & vbCrLf & vbCrLf & ex.Message)
                 Dim pom_wynik As Object = 0
             End Try
             st.Dispose()
@@ -171,7 +177,9 @@ Module GenerujDokumenty
                 st = New MemoryStream
 
                 Try
+                    Dim pom_poprzednie As Image = pom_zdjecie
                     pom_zdjecie = New Bitmap(pom_zdjecie, CInt(pom_zdjecie.Width * (1 - (pom_procent / 100))), CInt(pom_zdjecie.Height * (1 - (pom_procent / 100))))
+                    pom_poprzednie.Dispose()
                 Catch ex As Exception
                     GenerujDokumenty_BLAD = True
                     If Not IsNothing(ex.InnerException) Then
@@ -184,7 +192,9 @@ Module GenerujDokumenty
                 'Czy png czy jpeg, ustawiane wg roszerzenia (png to przezroczyste)
 
                 Try
+                    Dim pom_krok As Image = pom_zdjecie
                     pom_zdjecie = Resize(_Zdjecie2, pom_zdjecie.Width, pom_zdjecie.Height)
+                    pom_krok.Dispose()
                 Catch ex As Exception
                     If Not IsNothing(ex.InnerException) Then
                         dodajopis("#CBłąd konwersji pliku - zmiana rozmiaru bitmapy!" & vbCrLf & vbCrLf & ex.Message & vbCrLf & vbCrLf & ex.InnerException.Message)
@@ -212,6 +222,8 @@ Module GenerujDokumenty
                 JK_Bibliotekax_4.Module_JK_Funkcje.oo()
             Catch ex As Exception
                 Dim pom_plik As Object = _Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper
+                GenerujDokumenty_BLAD = True
+                dodajopis("#CBłąd konwersji pliku - zapis pliku " & pom_plik & "!" & vbCrLf & vbCrLf & ex.Message)
                 JK_Bibliotekax_4.Module_JK_Funkcje.oo()
             End Try
             st.Dispose()

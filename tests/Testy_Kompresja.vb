@@ -29,6 +29,9 @@ Public Class Testy_Kompresja
                      Assert.Equal(Imaging.ImageFormat.Png, _Obraz.RawFormat)
                      Assert.InRange(_Obraz.Width, 1, 269)
                  End Using
+                 _Folder_tymczasowy_foto1 = _Folder & "brak/"
+                 JK_Kompresuj_Zdjecie(_Folder, "duze.png", 0, 30000, 10)
+                 Assert.Equal(Color.Red, Dziennik().Single(Function(w) w.Text.StartsWith("Błąd konwersji pliku - zapis pliku " & _Folder & "brak/_duze.PNG!")).ForeColor)
              End Sub)
     End Sub
 
@@ -44,6 +47,9 @@ Public Class Testy_Kompresja
                  Using _Obraz = Image.FromFile(_Folder_tymczasowy_foto1 & "_szerokie.JPG")
                      Assert.Equal(New Size(450, 225), _Obraz.Size)
                  End Using
+                 _Folder_tymczasowy_foto1 = _Folder & "brak/"
+                 JK_Kompresuj_Zdjecie_Do_Wymiarow(_Folder, "szerokie.jpg", 0, 400, 300, True, 10)
+                 Assert.Equal(Color.Red, Dziennik().Single(Function(w) w.Text.StartsWith("Błąd konwersji pliku - zapis pliku " & _Folder & "brak/_szerokie.JPG!")).ForeColor)
              End Sub)
     End Sub
 
