@@ -528,7 +528,7 @@ Public Class Form1
                     Dim _conn As String = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & OpenFileDialog1.FileName & ";Extended Properties='Excel 12.0;HDR=YES';"
                     ' The demo reads only the first 10 rows. The sheet must be named Mapowania.
                     Dim Xsql_Wykaz As String = "SELECT " & IIf(_Czy_Wersja_Demo = True, " TOP  10 ", "") & " * FROM [Mapowania$]"
-                    Dim Xconnekcja_E As New OleDbConnection(_conn)
+                    Using Xconnekcja_E As New OleDbConnection(_conn)
                     Xconnekcja_E.Open()
                     Dim Xkomenda_E As New OleDbCommand(Xsql_Wykaz, Xconnekcja_E)
                     Dim Xadapter_E As New OleDbDataAdapter(Xkomenda_E)
@@ -537,6 +537,7 @@ Public Class Form1
                     Xkomenda_E.Dispose()
                     Xconnekcja_E.Close()
                     Xconnekcja_E.Dispose()
+                    End Using
                     Button_Zapisz.Enabled = True
                     dodajopis("Lista wczytana poprawnie (" & GenerujDokumenty._DataTable.Rows.Count & ").")
                 Catch ex As Exception
