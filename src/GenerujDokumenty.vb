@@ -110,12 +110,10 @@ Module GenerujDokumenty
                 ' The name is the folder value, an underscore, the base name and the upper-cased
                 ' extension, e.g. foto.png becomes _foto.PNG.
                 _zdjecie1.Save((_Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper).Trim)
-                Dim pom_wynik As Object = 0
             Catch ex As Exception
-                Dim pom_plik As Object = _Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper
+                Dim pom_plik As String = _Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper
                 GenerujDokumenty_BLAD = True
                 dodajopis("#CBłąd konwersji pliku - zapis pliku " & pom_plik & "!" & vbCrLf & vbCrLf & ex.Message)
-                Dim pom_wynik As Object = 0
             End Try
             st.Dispose()
             _zdjecie1.Dispose()
@@ -221,7 +219,7 @@ Module GenerujDokumenty
                 _zdjecie1.Save((_Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper).Trim)
                 JK_Bibliotekax_4.Module_JK_Funkcje.oo()
             Catch ex As Exception
-                Dim pom_plik As Object = _Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper
+                Dim pom_plik As String = _Folder_tymczasowy_foto1 & "_" & Mid(nazwa_Zdjecia, 1, InStrRev(nazwa_Zdjecia, ".") - 1) & Mid(nazwa_Zdjecia, InStrRev(nazwa_Zdjecia, ".")).ToUpper
                 GenerujDokumenty_BLAD = True
                 dodajopis("#CBłąd konwersji pliku - zapis pliku " & pom_plik & "!" & vbCrLf & vbCrLf & ex.Message)
                 JK_Bibliotekax_4.Module_JK_Funkcje.oo()
@@ -253,29 +251,27 @@ Module GenerujDokumenty
     ''' </summary>
     Public Function Resize(ByVal imgToResize As Image, ByVal sizex As Integer, ByVal sizey As Integer) As Bitmap
         Try
-            ' originalHeight holds the width and originialWidth the height, so factorH pairs with
-            ' sizex and factorW with sizey.
-            Dim originalHeight As Integer = imgToResize.Width
-            Dim originialWidth As Integer = imgToResize.Height
+            Dim originalWidth As Integer = imgToResize.Width
+            Dim originalHeight As Integer = imgToResize.Height
             Dim factor As Single = 0.0
             Dim newHeight As Integer
             Dim newWidth As Integer
             Dim factorH As Single = 0.0
             Dim factorW As Single = 0.0
-            factorH = CSng((sizex / originalHeight))
-            factorW = CSng((sizey / originialWidth))
+            factorW = CSng(sizex / originalWidth)
+            factorH = CSng(sizey / originalHeight)
 
             ' The smaller ratio wins, e.g. 1000x800 into 900x400 gives 0.9 and 0.5, so the output
             ' is 500x400.
-            If (factorW < factorH) Then
-                factor = factorW
-            Else
+            If (factorH < factorW) Then
                 factor = factorH
+            Else
+                factor = factorW
             End If
 
             ' Fix truncates, so neither side rounds up past the target.
-            newWidth = CInt(Fix(originalHeight * factor))
-            newHeight = CInt(Fix(originialWidth * factor))
+            newWidth = CInt(Fix(originalWidth * factor))
+            newHeight = CInt(Fix(originalHeight * factor))
             Dim output As New Bitmap(newWidth, newHeight)
             Dim g As Graphics = Graphics.FromImage(output)
 
