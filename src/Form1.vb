@@ -700,7 +700,7 @@ Public Class Form1
                     'POBIERANIE PLIKU Z LINKU
 
                     System.Net.ServicePointManager.Expect100Continue = True
-                    '2: Allow TLS 1.2 Protocole Requests
+                    'Allow TLS 1.2 Protocole Requests
                     System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
                     ' TLS 1.2 is forced before every download.
@@ -851,7 +851,7 @@ Public Class Form1
                 '----------------+
 
                 Try
-                    'Zdefiniowanie _NazwaPliku_Foto i _kod_towaru_foto
+                    'Zdefiniowanie _NazwaPliku_Foto i _nazwa_foto
                     _NazwaPliku_Foto = Mid(strFile, (sciezka & TextBox2.Text.Trim).Length + 1).ToUpper.Replace("." & TextBox_typ_Plikow.Text.Trim.ToUpper, "").Trim.ToUpper
                     ' Strips the base folder and prefix, removes ".type", then cuts at the last
                     ' end marker. With an empty prefix, type jpg and marker "_", "C:\F\ab12_1.jpg"
@@ -863,7 +863,7 @@ Public Class Form1
                     End If
 
                     Dim _sciezka_do_foto As String = ""
-                    Dim _kod_towaru_foto As String = ""
+                    Dim _nazwa_foto As String = ""
 
                     ' The first segment after the base folder is the item code: "C:\F\AB12\x.jpg"
                     ' looks up "AB12".
@@ -882,9 +882,9 @@ Public Class Form1
                         _sciezka_do_foto = sciezka & IIf(RadioButton_PoFolderach.Checked, Mid(strFile, sciezka.Length + 1).Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, sciezka)
                         ' Rebuilds the full path and then splits it at the last path separator.
                         ' "C:\F\AB12\sub\x.jpg" gives folder "C:\F\AB12\sub\" and file "x.jpg".
-                        _kod_towaru_foto = strFile.Replace(sciezka & IIf(RadioButton_PoFolderach.Checked, Mid(strFile, sciezka.Length + 1).Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, _NazwaPliku_Foto), "")
-                        _sciezka_do_foto += _kod_towaru_foto
-                        _kod_towaru_foto = Mid(_sciezka_do_foto, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar) + 1)
+                        _nazwa_foto = strFile.Replace(sciezka & IIf(RadioButton_PoFolderach.Checked, Mid(strFile, sciezka.Length + 1).Split(IO.Path.DirectorySeparatorChar)(0) & IO.Path.DirectorySeparatorChar, _NazwaPliku_Foto), "")
+                        _sciezka_do_foto += _nazwa_foto
+                        _nazwa_foto = Mid(_sciezka_do_foto, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar) + 1)
                         _sciezka_do_foto = Mid(_sciezka_do_foto, 1, InStrRev(_sciezka_do_foto, IO.Path.DirectorySeparatorChar))
                         oo()
                     Else
@@ -901,13 +901,13 @@ Public Class Form1
                         End If
                         ' The uppercased extension is kept, so "AB12_1.jpg" is passed as
                         ' "AB12_1.JPG".
-                        _kod_towaru_foto = Mid(strFile, sciezka.Length + 1).ToUpper
+                        _nazwa_foto = Mid(strFile, sciezka.Length + 1).ToUpper
                         _sciezka_do_foto = sciezka
                         oo()
                     End If
 
                     If _czy_jako_atrybut = True Then
-                        Dodaj_Atrybuty_Binarne(ITowar, _sciezka_do_foto, TextBox_Przedrostek_Nazy_Pliku.Text.Trim, _kod_towaru_foto, _czy_to_PDF)
+                        Dodaj_Atrybuty_Binarne(ITowar, _sciezka_do_foto, TextBox_Przedrostek_Nazy_Pliku.Text.Trim, _nazwa_foto, _czy_to_PDF)
                     End If
                     If _czy_jako_atrybut = False Then
                         Dim _TagLink As String = ""
@@ -917,7 +917,7 @@ Public Class Form1
 
 
                         ' Flat file mode never carries Tag values.
-                        Dodaj_Zalaczniki_Binarne(ITowar, _sciezka_do_foto, TextBox_Przedrostek_Nazy_Pliku.Text.Trim, _kod_towaru_foto, _TagLink, _TagAlt, _TagRel, _TagTitle, _czy_to_PDF)
+                        Dodaj_Zalaczniki_Binarne(ITowar, _sciezka_do_foto, TextBox_Przedrostek_Nazy_Pliku.Text.Trim, _nazwa_foto, _TagLink, _TagAlt, _TagRel, _TagTitle, _czy_to_PDF)
 
                     End If
 
@@ -945,17 +945,17 @@ Public Class Form1
   ''' <summary>
   ''' These handlers persist each change at once, except while loading.
   ''' </summary>
-  Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_Automatycznie_KompresujZdjecia.CheckedChanged
+  Private Sub CheckBox_Automatycznie_KompresujZdjecia_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_Automatycznie_KompresujZdjecia.CheckedChanged
     If _load = True Then Exit Sub
     Rejestr_Zapisz("Automatycznie zmniejszaj", IIf(CheckBox_Automatycznie_KompresujZdjecia.Checked, "TAK", "NIE"), False)
   End Sub
 
-  Private Sub NumericUpDown1_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown_WielkoscwBajtach.ValueChanged
+  Private Sub NumericUpDown_WielkoscwBajtach_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown_WielkoscwBajtach.ValueChanged
     If _load = True Then Exit Sub
     Rejestr_Zapisz("Zmniejszaj do rozmiaru", NumericUpDown_WielkoscwBajtach.Value, False)
   End Sub
 
-  Private Sub NumericUpDown2_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown_Postep_Kompresji.ValueChanged
+  Private Sub NumericUpDown_Postep_Kompresji_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown_Postep_Kompresji.ValueChanged
     If _load = True Then Exit Sub
     Rejestr_Zapisz("Zmniejszaj o procent", NumericUpDown_Postep_Kompresji.Value, False)
   End Sub
@@ -983,7 +983,7 @@ Public Class Form1
     Rejestr_Zapisz("Kod atrybutu foto", ComboBox_Atrybut.Text, False)
   End Sub
 
-  Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton_JedenWymiarDocelowe.CheckedChanged
+  Private Sub RadioButton_JedenWymiarDocelowe_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton_JedenWymiarDocelowe.CheckedChanged
 
   End Sub
 
